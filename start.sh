@@ -50,7 +50,7 @@ start_cluster() {
 }
 
 build() {
-    dotnet build "$ROOT/$1" -c Release -nologo -v q
+    dotnet build "$ROOT/$1" -c Release -nologo -v q -clp:NoSummary -p:WarningLevel=0
 }
 
 main() {
