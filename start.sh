@@ -8,7 +8,7 @@ ROOT=$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)
 install_packages() {
     local missing=()
     command -v mono >/dev/null || missing+=(mono-complete)
-    command -v xvfb-run >/dev/null || missing+=(xvfb xauth)
+    command -v Xvfb >/dev/null || missing+=(xvfb)
     [ -e /usr/share/fonts/opentype/ipafont-gothic/ipag.ttf ] || missing+=(fonts-ipafont-gothic)
     command -v fc-match >/dev/null || missing+=(fontconfig)
     ls /usr/lib/postgresql/*/bin/initdb >/dev/null 2>&1 || missing+=(postgresql)
@@ -26,6 +26,16 @@ start_printer() {
     for _ in $(seq 30); do lpstat -r >/dev/null 2>&1 && break; sleep 0.5; done
     lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
     lpadmin -d PDF
+}
+
+# Starts an Xvfb display of its own and exports DISPLAY.
+start_display() {
+    local n=90
+    while [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
+    Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 &
+    XVFB_PID=$!
+    for _ in $(seq 100); do [ -e /tmp/.X11-unix/X$n ] && break; sleep 0.1; done
+    export DISPLAY=:$n
 }
 
 as_postgres() {
@@ -61,11 +71,8 @@ main() {
     as_postgres test -e "$data/postmaster.pid" || start_cluster "$data" 55432
     build src/LP2548.vbproj
     cd "$ROOT/src/bin/Release/net48"
-    if [ -n "${DISPLAY:-}" ]; then
-        MONO_IOMAP=all exec mono LP2548.exe "$@"
-    else
-        MONO_IOMAP=all exec xvfb-run -a mono LP2548.exe "$@"
-    fi
+    [ -n "${DISPLAY:-}" ] || start_display
+    MONO_IOMAP=all exec mono LP2548.exe "$@"
 }
 
 if [ "${BASH_SOURCE[0]}" = "$0" ]; then

@@ -21,7 +21,9 @@ cd "$ROOT/tests/bin/Release/net48"
 export LP2548_TEST_DB="Host=localhost;Port=$port;Database=lp2548;Username=postgres"
 export MONO_IOMAP=all
 status=0
-xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe LP2548.Tests.dll -noappdomain -parallel none "$@" | tee /tmp/lp2548-tests.log || status=$?
+start_display
+trap 'stop_cluster; kill $XVFB_PID 2>/dev/null || true' EXIT
+mono xunit.console.exe LP2548.Tests.dll -noappdomain -parallel none "$@" | tee /tmp/lp2548-tests.log || status=$?
 # The runner's summary as one plain line.
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' /tmp/lp2548-tests.log | tail -1 |
     while read -r total errors failed skipped; do

@@ -485,10 +485,10 @@ Partial Public Class FrmLP2548
             ' with its defaults.
             Select Case mintTag
                 Case 5
-                    ' Slashes are removed, the digits are read as an integer, and slashes are put
+                    ' Slashes are removed, the digits are read as a number, and slashes are put
                     ' back at fixed positions, so an 8-digit value becomes yyyy/MM/dd. IsDate then
-                    ' rejects impossible values such as month 13.
-                    If IsDate(Format(CInt(Replace(txt基準日.Text, "/", "")), "0000/00/00")) Then
+                    ' rejects impossible values such as month 13, and an empty box (read as 0).
+                    If IsDate(Format(Val(Replace(txt基準日.Text, "/", "")), "0000/00/00")) Then
                         .mclMCalender1.SelectionEnd = CDate(Format(Format(CInt(Replace(txt基準日.Text, "/", "")), "0000/00/00"), ""))
                     Else
                         .mclMCalender1.SelectionEnd = CDate(Format(gintSTART_Date, "0000/00/00"))

@@ -184,3 +184,10 @@ Friend Module Harness
     End Function
 
 End Module
+
+''' <summary>Calls a method of the program that its keys reach only through the database or a dialog.</summary>
+Friend Module Reach
+    Public Function CallPrivate(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    End Function
+End Module
