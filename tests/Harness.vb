@@ -149,6 +149,19 @@ Friend Module Harness
                 End Sub)
     End Sub
 
+    ''' <summary>When the next save-file dialog opens, fileName is typed and saved (Nothing: cancelled).</summary>
+    Public Sub AnswerSave(fileName As String)
+        Enqueue(Function(f) f.GetType().Name = "DialogForm",
+                Sub(f)
+                    If fileName Is Nothing Then
+                        Find(Of Button)(f, "Cancel").PerformClick()
+                    Else
+                        f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                        Find(Of Button)(f, "Save").PerformClick()
+                    End If
+                End Sub)
+    End Sub
+
     Private Sub Enqueue(matches As Func(Of Form, Boolean), reply As Action(Of Form))
         mAnswers.Enqueue(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(matches, reply))
         If mTimer Is Nothing Then
