@@ -6,6 +6,7 @@ ROOT=$(cd "$(dirname "${BASH_SOURCE[0]}")" && pwd)
 source "$ROOT/start.sh"
 
 install_packages
+command -v pdftotext >/dev/null || DEBIAN_FRONTEND=noninteractive apt-get install -y -qq poppler-utils >/dev/null
 start_printer
 cluster=$(mktemp -d /tmp/lp2548-test-XXXXXX)
 port=55433

@@ -379,12 +379,12 @@ Partial Public Class FrmLP2548
         mblnChk_Cancel = True
         subInit_Control()
 
-        '終了と戻る、クリアのみ
+        '終了、クリアと出力(表示・即印字・ＰＤＦ・EXECL)
         mblnFkeyUse(1) = True   '終了
         mblnFkeyUse(3) = True   'クリア
-        mblnFkeyUse(5) = False   '検索
-        mblnFkeyUse(6) = False  '詳細
-        mblnFkeyUse(7) = False  'マスタ
+        mblnFkeyUse(5) = True   '表示
+        mblnFkeyUse(6) = True   '即印字
+        mblnFkeyUse(7) = True   'ＰＤＦ
         mblnFkeyUse(8) = True   '一覧
         mblnFkeyUse(12) = False  '項目
         mblnFkeyUse(13) = False

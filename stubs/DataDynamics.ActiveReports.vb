@@ -314,7 +314,9 @@ Namespace DataDynamics.ActiveReports
     Public Class Viewer
         Inherits ScrollableControl
 
+        Private Const C_DPI As Integer = 96
         Private mDocument As Document.Document
+        Private ReadOnly mImages As New List(Of Bitmap)
 
         Public Sub New()
             AutoScroll = True
@@ -322,42 +324,45 @@ Namespace DataDynamics.ActiveReports
             BackColor = Color.DimGray
         End Sub
 
+        ''' <summary>The document shown; its pages are drawn once, at 96 dots an inch.</summary>
         Public Property Document As Document.Document
             Get
                 Return mDocument
             End Get
             Set(value As Document.Document)
                 mDocument = value
+                mImages.Clear()
+                For Each page In value.Pages
+                    Dim image As New Bitmap(CInt(page.Width * C_DPI), CInt(page.Height * C_DPI))
+                    image.SetResolution(C_DPI, C_DPI)
+                    Using g = Graphics.FromImage(image)
+                        g.Clear(Color.White)
+                        page.Render(g, C_DPI, C_DPI)
+                    End Using
+                    mImages.Add(image)
+                Next
                 PerformLayout()
                 Invalidate()
             End Set
         End Property
 
-        Private ReadOnly Property PixelsPerInch As Single
+        Private ReadOnly Property Scale As Single
             Get
-                If mDocument Is Nothing OrElse mDocument.Pages.Count = 0 Then Return 96
-                Return (ClientSize.Width - 24) / mDocument.Pages(0).Width
+                Return If(mImages.Count = 0, 1, CSng((ClientSize.Width - 24) / mImages(0).Width))
             End Get
         End Property
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
-            If mDocument Is Nothing OrElse mDocument.Pages.Count = 0 Then Exit Sub
-            AutoScrollMinSize = New Size(0, CInt(mDocument.Pages.Sum(Function(p) p.Height * PixelsPerInch + 12)))
+            AutoScrollMinSize = New Size(0, CInt(mImages.Sum(Function(i) i.Height * Scale + 12)))
         End Sub
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
-            If mDocument Is Nothing Then Exit Sub
             Dim top As Single = 12 + AutoScrollPosition.Y
-            For Each page In mDocument.Pages
-                Dim state = e.Graphics.Save()
-                e.Graphics.TranslateTransform(12, top)
-                e.Graphics.ScaleTransform(PixelsPerInch, PixelsPerInch)
-                e.Graphics.FillRectangle(Brushes.White, 0, 0, page.Width, page.Height)
-                page.Render(e.Graphics)
-                e.Graphics.Restore(state)
-                top += page.Height * PixelsPerInch + 12
+            For Each image In mImages
+                e.Graphics.DrawImage(image, 12, top, image.Width * Scale, image.Height * Scale)
+                top += image.Height * Scale + 12
             Next
         End Sub
     End Class
@@ -378,8 +383,8 @@ Namespace DataDynamics.ActiveReports.Document
                 Dim index = 0
                 AddHandler printDocument.PrintPage,
                     Sub(sender, e)
-                        e.Graphics.PageUnit = GraphicsUnit.Inch
-                        Pages(index).Render(e.Graphics)
+                        ' A printer's page unit is 1/100 inch; libgdiplus places text in points there.
+                        Pages(index).Render(e.Graphics, 100, 72)
                         index += 1
                         e.HasMorePages = index < Pages.Count
                     End Sub
@@ -401,10 +406,10 @@ Namespace DataDynamics.ActiveReports.Document
             _FontName = fontName
         End Sub
 
-        ''' <summary>Draws the page on a Graphics that counts in inches.</summary>
-        Public Sub Render(ByVal g As Graphics)
+        ''' <summary>Draws the page on a Graphics whose page unit is 1/unitsPerInch inch (1/textUnitsPerInch for text).</summary>
+        Public Sub Render(ByVal g As Graphics, ByVal unitsPerInch As Single, ByVal textUnitsPerInch As Single)
             For Each item In Items
-                item.Render(g, Me)
+                item.Render(g, Me, If(TypeOf item Is PageText, textUnitsPerInch, unitsPerInch))
             Next
         End Sub
 
@@ -415,7 +420,7 @@ Namespace DataDynamics.ActiveReports.Document
     End Class
 
     Public MustInherit Class PageItem
-        Friend MustOverride Sub Render(g As Graphics, page As Page)
+        Friend MustOverride Sub Render(g As Graphics, page As Page, unitsPerInch As Single)
         Friend MustOverride Sub Render(g As XGraphics, page As Page)
     End Class
 
@@ -427,10 +432,16 @@ Namespace DataDynamics.ActiveReports.Document
         Public Property Bold As Boolean
         Public Property Alignment As StringAlignment
 
-        Friend Overrides Sub Render(g As Graphics, page As Page)
-            Using font As New Font(page.FontName, FontSize, If(Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Point),
-                  format As New StringFormat With {.Alignment = Alignment, .LineAlignment = StringAlignment.Center}
-                g.DrawString(Text, font, Brushes.Black, Bounds, format)
+        ' Text is drawn from a point and aligned by its measured size: libgdiplus draws no text into
+        ' a layout rectangle when printing.
+        Friend Overrides Sub Render(g As Graphics, page As Page, unitsPerInch As Single)
+            If Text = "" Then Exit Sub
+            Using font As New Font(page.FontName, FontSize, If(Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Point)
+                Dim size = g.MeasureString(Text, font)
+                Dim x = Bounds.X * unitsPerInch
+                Dim spare = Bounds.Width * unitsPerInch - size.Width
+                If Alignment = StringAlignment.Center Then x += spare / 2 Else If Alignment = StringAlignment.Far Then x += spare
+                g.DrawString(Text, font, Brushes.Black, x, Bounds.Y * unitsPerInch + (Bounds.Height * unitsPerInch - size.Height) / 2)
             End Using
         End Sub
 
@@ -449,9 +460,9 @@ Namespace DataDynamics.ActiveReports.Document
         ''' <summary>Weight in points.</summary>
         Public Property Weight As Single
 
-        Friend Overrides Sub Render(g As Graphics, page As Page)
-            Using pen As New Pen(Color.Black, Weight / 72)
-                g.DrawLine(pen, From, [To])
+        Friend Overrides Sub Render(g As Graphics, page As Page, unitsPerInch As Single)
+            Using pen As New Pen(Color.Black, Weight / 72 * unitsPerInch)
+                g.DrawLine(pen, From.X * unitsPerInch, From.Y * unitsPerInch, [To].X * unitsPerInch, [To].Y * unitsPerInch)
             End Using
         End Sub
 
