@@ -545,6 +545,9 @@ Partial Public Class FrmLP2548
                         End If
                     End If
                 End If
+            Case 17                 '設定
+                Dim frm設定 As New FrmLP2548_設定
+                frm設定.ShowDialog()
         End Select
     End Sub
 #End Region

@@ -388,7 +388,7 @@ Partial Public Class FrmLP2548
         mblnFkeyUse(8) = True   '一覧
         mblnFkeyUse(12) = False  '項目
         mblnFkeyUse(13) = False
-        mblnFkeyUse(17) = False
+        mblnFkeyUse(17) = True   '設定
         subFkey_Function()
         mblnChk_Cancel = False
     End Sub
