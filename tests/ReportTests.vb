@@ -73,7 +73,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub F6_PrintsToTheDefaultPrinter()
-        Dim folder = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim folder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim before = If(Directory.Exists(folder), Directory.GetFiles(folder), {})
         OnUi(Sub()
                  ExcelTests.PrepareQuarter()
