@@ -123,7 +123,7 @@ Namespace DataDynamics.ActiveReports
                 If mPage Is Nothing Then StartPage()
                 section.Height = section.DesignHeight
                 section.RaiseFormat()
-                If Not section.Visible OrElse section.Height <= 0 Then Exit Sub
+                If section.Height <= 0 Then Exit Sub
                 If mTop + section.Height > mReport.PageHeight - mReport.Margin - FooterHeight Then
                     Finish()
                     StartPage()
@@ -199,7 +199,6 @@ Namespace DataDynamics.ActiveReports
         Public Property Name As String
         ''' <summary>Height in inches; set back to the layout's height before each Format.</summary>
         Public Property Height As Single
-        Public Property Visible As Boolean = True
         ''' <summary>Field whose change starts a new group (group headers).</summary>
         Public Property DataField As String = ""
         Public ReadOnly Property Controls As New List(Of ARControl)
@@ -413,10 +412,6 @@ Namespace DataDynamics.ActiveReports.Document
             Next
         End Sub
 
-        ''' <summary>All the page's texts, in the order they were placed.</summary>
-        Public Function GetText() As String
-            Return String.Join(vbLf, Items.OfType(Of PageText).Select(Function(t) t.Text))
-        End Function
     End Class
 
     Public MustInherit Class PageItem

@@ -44,6 +44,7 @@ Public Class DateTests
                               CallPrivate(f3, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                               form.btn選択_店舗.Focus()
                               Assert.Same(form.btn選択_店舗, form.ActiveControl)
+                              CallPrivate(f3, "OnMouseLeave", EventArgs.Empty)
                           End Sub)
              End Sub)
     End Sub

@@ -60,7 +60,7 @@ Public Class ReportTests
                               ExcelTests.ChooseStore101(form)
                               Answer(Of mFrmRptPrint)(Sub(preview)
                                                           Dim viewer = Find(Of DataDynamics.ActiveReports.Viewer)(preview)
-                                                          pages = viewer.Document.Pages.Select(Function(p) p.GetText().Replace(vbLf, " ") & " ").ToArray()
+                                                          pages = viewer.Document.Pages.Select(Function(p) String.Join(" ", p.Items.OfType(Of DataDynamics.ActiveReports.Document.PageText).Select(Function(t) t.Text)) & " ").ToArray()
                                                           Press(preview, Keys.F1)
                                                       End Sub)
                               Press(form, Keys.F5)
