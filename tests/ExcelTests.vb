@@ -33,8 +33,14 @@ Public Class ExcelTests
         form.txt基準日.Text = "2024/03/16"
     End Sub
 
-    Private Shared Function NewFile(extension As String) As String
+    Friend Shared Function NewFile(extension As String) As String
         Return Path.Combine(Path.GetTempPath(), "lp2548-" & Guid.NewGuid().ToString("N") & extension)
+    End Function
+
+    Private Shared Function ReadSheet(file As String) As NPOI.SS.UserModel.ISheet
+        Using stream = IO.File.OpenRead(file)
+            Return New HSSFWorkbook(stream).GetSheet("全店")
+        End Using
     End Function
 
     <Fact>
@@ -51,10 +57,7 @@ Public Class ExcelTests
                           End Sub)
              End Sub)
         Assert.Equal("ＥＸＣＥＬ作成終了しました。", message)
-        Dim sheet As NPOI.SS.UserModel.ISheet
-        Using stream = IO.File.OpenRead(file)
-            sheet = New HSSFWorkbook(stream).GetSheet("全店")
-        End Using
+        Dim sheet = ReadSheet(file)
         Dim cell = Function(row As Integer, column As Integer) sheet.GetRow(row).GetCell(column).NumericCellValue
         Assert.Equal("2024/02月", sheet.GetRow(1).GetCell(13).StringCellValue)
         ' 売上: quarter, share, year on year, last year; month 1 and its ratio; month 3 ratio.
@@ -83,11 +86,9 @@ Public Class ExcelTests
                               Press(form, Keys.F8)
                           End Sub)
              End Sub)
-        Using stream = IO.File.OpenRead(file)
-            Dim sheet = New HSSFWorkbook(stream).GetSheet("全店")
-            Assert.Equal(15000.0, sheet.GetRow(3).GetCell(13).NumericCellValue)
-            Assert.Equal(30.0, sheet.GetRow(10).GetCell(13).NumericCellValue)
-        End Using
+        Dim sheet = ReadSheet(file)
+        Assert.Equal(15000.0, sheet.GetRow(3).GetCell(13).NumericCellValue)
+        Assert.Equal(30.0, sheet.GetRow(10).GetCell(13).NumericCellValue)
         IO.File.Delete(file)
     End Sub
 

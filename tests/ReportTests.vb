@@ -33,7 +33,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub F7_WritesTheReportAsPdf()
-        Dim file = Path.Combine(Path.GetTempPath(), "lp2548-" & Guid.NewGuid().ToString("N") & ".pdf")
+        Dim file = ExcelTests.NewFile(".pdf")
         Dim message As String = Nothing
         OnUi(Sub()
                  ExcelTests.PrepareQuarter()
