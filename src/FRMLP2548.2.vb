@@ -356,7 +356,7 @@ Partial Public Class FrmLP2548
                             .Cell(gintRow_Pos + intRowCnt, intColumn).NumberFormat = "#,##0"
                         ' Ratio columns get one decimal place, but only on the rows listed below.
                         ' Other rows keep the default format.
-                        Case 5, 6, 8, 11, 14, 15, 17, 20, 23, 24, 26, 30, 32, 33, 35
+                        Case 2, 5, 6, 8, 11, 14, 15, 17, 20, 23, 24, 26, 29, 32, 33, 35
                             Select Case intRowCnt
                                 Case 2, 3, 9, 10, 12, 13, 71
                                     .Cell(gintRow_Pos + intRowCnt, intColumn).NumberFormat = "0.0" '対象カラムは小数点第１位
@@ -416,7 +416,7 @@ Partial Public Class FrmLP2548
             .Columns(25).Width = 1200   '前年値
             .Columns(28).Width = 1200   '予算値
             .Columns(31).Width = 1200   '実績値
-            .Columns(35).Width = 1200
+            .Columns(34).Width = 1200   '前年値
         End With
     End Sub
 #End Region

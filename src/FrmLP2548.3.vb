@@ -384,12 +384,14 @@ Partial Public Class FrmLP2548
             Select Case intNo
 
                 ' Each listed LINE goes to sheet offset LINE + 1, which lines up with the labels:
-                ' 1 to 2 (sales), 8 to 9, 9 to 10, 11 to 12, 12 to 13, 70 to 71.
+                ' 1 to 2 (sales), 2 to 3 (employee sales), 8 to 9, 9 to 10, 11 to 12, 12 to 13, 70 to 71.
                 Case 1
 
                     SubData_Set_Sub(2, Row)
 
                 Case 2
+
+                    SubData_Set_Sub(3, Row)
 
                 Case 8
 
@@ -429,8 +431,7 @@ Partial Public Class FrmLP2548
             .Cell((gintRow_Pos + intR), 4).SetValue(CDec(Row.Item("URKEI4")))
 
             Select Case intR
-                ' The H column is filled only for rows 2 and 3. Of the rows the shown callers
-                ' pass, only row 2 gets it.
+                ' The H column is filled only for rows 2 and 3 (sales and employee sales).
                 Case 2, 3
 
                     .Cell((gintRow_Pos + intR), 5).SetValue(CDec(Row.Item("URKEIH4")))

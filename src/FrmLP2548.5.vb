@@ -215,6 +215,9 @@ Partial Public Class FrmLP2548
             CntFP.cntsubFP_Disp(6)
             CntFP.Refresh()
             Fncデーター取得処理 = Fnc本年取得U()
+            If Fncデーター取得処理 = True Then
+                Fncデーター取得処理 = Fnc本年社員販売()
+            End If
         End If
         '前年取得
         If Fncデーター取得処理 = True Then
@@ -222,6 +225,9 @@ Partial Public Class FrmLP2548
             CntFP.cntsubFP_Disp(6)
             CntFP.Refresh()
             Fncデーター取得処理 = Fnc前年取得U()
+            If Fncデーター取得処理 = True Then
+                Fncデーター取得処理 = Fnc本年社員販売Z()
+            End If
         End If
         '商品原価取得
         If Fncデーター取得処理 = True Then

@@ -411,7 +411,7 @@ FncExit:
 					Continue For
 				End If
 				
-				decDKin = CDec(.Item("TOT1_KOSU")) * CInt(drwData_Syohn.Item("DKIN"))
+				decDKin = CDec(.Item("TOT1_KOSU")) * CDec(drwData_Syohn.Item("DKIN"))
 				
 				' Slot 0 is the opening stock. Slots 1 to 3 are the running stock at the end of
 				' each month, so the opening amount starts all four slots. Nothing here resets the

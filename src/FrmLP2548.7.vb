@@ -496,6 +496,7 @@ Partial Public Class FrmLP2548
                         ' given no other argument.
                         gintPrintType = 1 'プレビュー
                         mFrm.ShowDialog()
+                        mFrm.Dispose()
                         mFrm = Nothing
                     End If
 
@@ -507,6 +508,7 @@ Partial Public Class FrmLP2548
                     If Fncデーター取得処理() = True Then
                         gintPrintType = 2 '印刷イメージ
                         mFrm.ShowDialog()
+                        mFrm.Dispose()
                         mFrm = Nothing
                     End If
                 End If
@@ -520,6 +522,7 @@ Partial Public Class FrmLP2548
                             gintPrintType = 3 'PDF作成
 
                             mFrm.ShowDialog()
+                            mFrm.Dispose()
                             mFrm = Nothing
                         End If
                     End If
@@ -548,6 +551,7 @@ Partial Public Class FrmLP2548
             Case 17                 '設定
                 Dim frm設定 As New FrmLP2548_設定
                 frm設定.ShowDialog()
+                frm設定.Dispose()
         End Select
     End Sub
 #End Region

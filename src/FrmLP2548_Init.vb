@@ -487,9 +487,10 @@ Partial Public Class FrmLP2548
                 Case 5
                     ' Slashes are removed, the digits are read as a number, and slashes are put
                     ' back at fixed positions, so an 8-digit value becomes yyyy/MM/dd. IsDate then
-                    ' rejects impossible values such as month 13, and an empty box (read as 0).
+                    ' rejects impossible values such as month 13. Val reads only the leading digits,
+                    ' so a letter typed in the box does not stop the calendar.
                     If IsDate(Format(Val(Replace(txt基準日.Text, "/", "")), "0000/00/00")) Then
-                        .mclMCalender1.SelectionEnd = CDate(Format(Format(CInt(Replace(txt基準日.Text, "/", "")), "0000/00/00"), ""))
+                        .mclMCalender1.SelectionEnd = CDate(Format(Format(Val(Replace(txt基準日.Text, "/", "")), "0000/00/00"), ""))
                     Else
                         .mclMCalender1.SelectionEnd = CDate(Format(gintSTART_Date, "0000/00/00"))
                     End If
@@ -515,6 +516,7 @@ Partial Public Class FrmLP2548
 
         End With
 
+        frmMCalender.Dispose()
         frmMCalender = Nothing
 
         'テスト追加

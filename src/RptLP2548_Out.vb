@@ -14,6 +14,8 @@ Public Class RptLP2548_Out
     ''' </summary>
     Dim mintDitailMax As Integer = gdtbMain.Rows.Count
     Dim RowM As DataRow
+    ''' <summary>The group header's height from the layout, given back after an empty heading.</summary>
+    Dim msngGrpH1Height As Single
     ''' <summary>
     ''' DataInitialize runs once, before the first FetchData, so the field list must be built here
     ''' before any row sets a value. The header values set below stay the same for the whole print.
@@ -234,11 +236,13 @@ Public Class RptLP2548_Out
 
     ''' <summary>
     ''' The Format event runs before the header band is laid out. Setting Height here therefore
-    ''' removes the space of a header whose heading is empty.
+    ''' removes the space of a header whose heading is empty, and gives it back for a heading.
     ''' </summary>
     Private Sub GrpH1_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles GrpH1.Format
         If Me.lblHTitle.Text = "" Then
             GrpH1.Height = 0
+        Else
+            GrpH1.Height = msngGrpH1Height
         End If
 
     End Sub
@@ -252,6 +256,7 @@ Public Class RptLP2548_Out
     Public Sub New()
         MyBase.New()
         InitializeReport()
+        msngGrpH1Height = GrpH1.Height
     End Sub
 
     Public WithEvents PageHeader As DataDynamics.ActiveReports.PageHeader = Nothing

@@ -54,7 +54,7 @@ Namespace DataDynamics.ActiveReports
                     Case Else : section = New Detail
                 End Select
                 section.Name = CStr(element.Attribute("Name"))
-                section.DesignHeight = Inches(element, "Height", 0)
+                section.Height = Inches(element, "Height", 0)
                 section.DataField = If(CStr(element.Attribute("DataField")), "")
                 For Each item In element.Elements("Control")
                     section.Controls.Add(ARControl.FromLayout(item))
@@ -115,13 +115,12 @@ Namespace DataDynamics.ActiveReports
 
             Private ReadOnly Property FooterHeight As Single
                 Get
-                    Return mReport.Sections.OfType(Of PageFooter).Sum(Function(s) s.DesignHeight)
+                    Return mReport.Sections.OfType(Of PageFooter).Sum(Function(s) s.Height)
                 End Get
             End Property
 
             Public Sub Write(section As Section)
                 If mPage Is Nothing Then StartPage()
-                section.Height = section.DesignHeight
                 section.RaiseFormat()
                 If section.Height <= 0 Then Exit Sub
                 If mTop + section.Height > mReport.PageHeight - mReport.Margin - FooterHeight Then
@@ -143,7 +142,6 @@ Namespace DataDynamics.ActiveReports
                 mReport.Document.Pages.Add(mPage)
                 mTop = mReport.Margin
                 For Each header In mReport.Sections.OfType(Of PageHeader)
-                    header.Height = header.DesignHeight
                     header.RaiseFormat()
                     Place(header)
                 Next
@@ -197,12 +195,11 @@ Namespace DataDynamics.ActiveReports
     Public MustInherit Class Section
         Public Event Format(ByVal sender As Object, ByVal e As EventArgs)
         Public Property Name As String
-        ''' <summary>Height in inches; set back to the layout's height before each Format.</summary>
+        ''' <summary>Height in inches, from the layout; a change made in Format stays for later ones.</summary>
         Public Property Height As Single
         ''' <summary>Field whose change starts a new group (group headers).</summary>
         Public Property DataField As String = ""
         Public ReadOnly Property Controls As New List(Of ARControl)
-        Friend DesignHeight As Single
 
         Friend Sub RaiseFormat()
             RaiseEvent Format(Me, EventArgs.Empty)

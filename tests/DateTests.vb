@@ -67,6 +67,15 @@ Public Class DateTests
                               Assert.Equal(#3/16/2024#, opened)
                               Assert.Equal(Day.Monday, firstDay)
                               Assert.Equal("2024/05/20", form.txt基準日.Text)
+                              ' A letter typed after the date: the calendar still opens, at the date.
+                              form.txt基準日.Text = "20240316x"
+                              Answer(Of mFrmMCalender)(Sub(calendar)
+                                                           opened = calendar.mclMCalender1.SelectionStart
+                                                           Find(Of Button)(calendar, "取消").PerformClick()
+                                                       End Sub)
+                              KeyDown(form.txt基準日, Keys.Home)
+                              Assert.Equal(#3/16/2024#, opened)
+                              Assert.Equal("20240316x", form.txt基準日.Text)
                           End Sub)
              End Sub)
     End Sub

@@ -5,7 +5,7 @@ Imports Npgsql
 Public Class ExcelTests
 
     ''' <summary>Stores 101 and 102; store 101 sells product 5001 (unit cost 300) over this year's
-    ''' and last year's February to April, buys it in, and has trial sales in March.</summary>
+    ''' and last year's February to April, buys it in, and has trial and employee sales in March.</summary>
     Friend Shared Sub PrepareQuarter()
         Prepare()
         Sql("INSERT INTO TENPO VALUES (1, 101, '本店'), (1, 102, '駅前店')")
@@ -18,6 +18,7 @@ Public Class ExcelTests
             "(20240201, 101, 5001, 0, 9, 10, 0, 0, 0, 0)," &
             "(20240220, 101, 5001, 0, 53, 5, 1500, 0, 0, 0), (20240415, 101, 5001, 0, 53, 10, 3000, 0, 0, 0)," &
             "(20240305, 101, 5001, 6, 19, 0, 0, 700, 0, 0), (20240306, 101, 5001, 1, 19, 0, 0, 900, 0, 0)," &
+            "(20240307, 101, 5001, 5, 19, 0, 0, 400, 0, 0), (20230308, 101, 5001, 5, 19, 0, 0, 300, 0, 0)," &
             "(20230210, 101, 5001, 0, 39, 0, 0, 0, 8000, 0), (20230210, 101, 5001, 0, 51, 0, 0, 0, 0, 20)," &
             "(20230310, 101, 5001, 0, 39, 0, 0, 0, 12000, 0), (20230310, 101, 5001, 0, 51, 0, 0, 0, 0, 24)," &
             "(20230410, 101, 5001, 0, 39, 0, 0, 0, 10000, 0), (20230410, 101, 5001, 0, 51, 0, 0, 0, 0, 25)")
@@ -60,8 +61,12 @@ Public Class ExcelTests
         Dim sheet = ReadSheet(file)
         Dim cell = Function(row As Integer, column As Integer) sheet.GetRow(row).GetCell(column).NumericCellValue
         Assert.Equal("2024/02月", sheet.GetRow(1).GetCell(13).StringCellValue)
-        ' 売上: quarter, share, year on year, last year; month 1 and its ratio; month 3 ratio.
-        Assert.Equal({30000.0, 100, 100, 30000, 10000, 125, 8000, 80}, {cell(3, 4), cell(3, 5), cell(3, 6), cell(3, 7), cell(3, 13), cell(3, 15), cell(3, 16), cell(3, 33)})
+        ' 売上: quarter, year on year, last year; month 1 and its ratio; month 3 ratio.
+        Assert.Equal({30000.0, 100, 30000, 10000, 125, 8000, 80}, {cell(3, 4), cell(3, 6), cell(3, 7), cell(3, 13), cell(3, 15), cell(3, 16), cell(3, 33)})
+        ' 社員販売売上: free category 5 only, subtracted, this year and last year; the sales share
+        ' is of 売上 plus it.
+        Assert.Equal({-400.0, -400, -300, -300}, {cell(4, 4), cell(4, 22), cell(4, 7), cell(4, 25)})
+        Assert.Equal(30000 / 29600 * 100, cell(3, 5), 6)
         ' 客数 and 客単価
         Assert.Equal({66.0, 69, 20, 500, 400, 125}, {cell(10, 4), cell(10, 7), cell(10, 13), cell(11, 13), cell(11, 16), cell(11, 15)})
         Assert.Equal(66 / 69 * 100, cell(10, 6), 6)
