@@ -42,10 +42,15 @@ as_postgres() {
     if [ "$(id -u)" = 0 ]; then runuser -u postgres -- "$@"; else "$@"; fi
 }
 
+# The newest installed PostgreSQL's bin folder.
+pg_bin() {
+    dirname "$(ls /usr/lib/postgresql/*/bin/initdb | sort -V | tail -1)"
+}
+
 # start_cluster DIR PORT: a PostgreSQL cluster in DIR on PORT with database lp2548 and the schema.
 start_cluster() {
     local dir=$1 port=$2 bin
-    bin=$(dirname "$(ls /usr/lib/postgresql/*/bin/initdb | sort -V | tail -1)")
+    bin=$(pg_bin)
     if [ ! -e "$dir/PG_VERSION" ]; then
         mkdir -p "$dir"
         [ "$(id -u)" = 0 ] && chown postgres "$dir"

@@ -11,7 +11,7 @@ start_printer
 cluster=$(mktemp -d /tmp/lp2548-test-XXXXXX)
 port=55433
 stop_cluster() {
-    as_postgres "$(dirname "$(ls /usr/lib/postgresql/*/bin/pg_ctl | sort -V | tail -1)")/pg_ctl" -D "$cluster" -m immediate stop >/dev/null 2>&1 || true
+    as_postgres "$(pg_bin)/pg_ctl" -D "$cluster" -m immediate stop >/dev/null 2>&1 || true
     rm -rf "$cluster"
 }
 trap stop_cluster EXIT

@@ -12,8 +12,6 @@ Public Class mFrmRptPrint
         Me.ClientSize = New Size(1012, 713)
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.KeyPreview = True
-        gcntFP.Dock = DockStyle.Bottom
-        gcntFP.Height = 100
         Me.Controls.Add(mViewer)
     End Sub
 
@@ -21,6 +19,8 @@ Public Class mFrmRptPrint
         Dim rpt As New RptLP2548_Out
 
         'ファンクションパネル(進捗表示)
+        gcntFP.Dock = DockStyle.Bottom
+        gcntFP.Height = 100
         Me.Controls.Add(gcntFP)
         gcntFP.mcntFP_Init()
         gcntFP.mcntFPintF_FUNC(1) = True

@@ -84,9 +84,10 @@ Namespace Frm集計明細
             Dim keys As New List(Of String) From {"TENPO"}
             If gPara基本(10).intGroup > 0 Then keys.Add("SYOHN")
             If gPara基本(40).intGroup > 0 Then keys.Add("FRKUBN")
+            Dim items = Enumerable.Range(0, C_MAX_PARA + 1).Where(Function(i) gPara取得(i).blnGetFlag).ToArray()
             Dim where As New List(Of String) From {"KOUMOKU = ANY(@items)"}
             mCommand = New NpgsqlCommand()
-            mCommand.Parameters.AddWithValue("items", Enumerable.Range(0, C_MAX_PARA + 1).Where(Function(i) gPara取得(i).blnGetFlag).ToArray())
+            mCommand.Parameters.AddWithValue("items", items)
             If gPara基本(1).blnWhereFlag Then
                 where.Add("YMD BETWEEN @from AND @to")
                 mCommand.Parameters.AddWithValue("from", CInt(gPara基本(1).lngFrom))
@@ -102,7 +103,7 @@ Namespace Frm集計明細
                 " GROUP BY " & String.Join(", ", keys) & ", KOUMOKU ORDER BY " & String.Join(", ", keys)
             mCommand.Connection = gcnnMate.Npgsql
             Dim command = mCommand
-            Task.Run(Function() Fetch(command)).ContinueWith(Sub(t) BeginInvoke(New Action(Sub() subFinish(t, keys))))
+            Task.Run(Function() Fetch(command)).ContinueWith(Sub(t) BeginInvoke(New Action(Sub() subFinish(t, keys, items))))
         End Sub
 
         Private Shared Function Fetch(ByVal command As NpgsqlCommand) As DataTable
@@ -121,7 +122,7 @@ Namespace Frm集計明細
 
         ''' <summary>Turns the sums per key and item into one row per key with the item_field
         ''' columns, totals 41 and 42 included, then closes.</summary>
-        Private Sub subFinish(ByVal fetch As Task(Of DataTable), ByVal keys As List(Of String))
+        Private Sub subFinish(ByVal fetch As Task(Of DataTable), ByVal keys As List(Of String), ByVal items As Integer())
             If fetch.IsFaulted OrElse gblnCancel Then
                 gblnCancel = True
                 Close()
@@ -133,7 +134,6 @@ Namespace Frm集計明細
                 output.Columns.Add("G" & key, keyTypes(key))
             Next
             output.PrimaryKey = output.Columns.Cast(Of DataColumn).ToArray()
-            Dim items = Enumerable.Range(0, C_MAX_PARA + 1).Where(Function(i) gPara取得(i).blnGetFlag).ToList()
             Dim fields = FieldNames.Keys.Where(Function(i) gPara明細(i).blnGetFlag).ToList()
             For Each item In items
                 For Each field In fields
