@@ -241,7 +241,7 @@ Partial Public Class FrmLP2548
     '-------------------------------------------------------------------------------
     '  閉じるボタンイベント
     '-------------------------------------------------------------------------------
-    Private Sub frmMT2540_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub FrmLP2548_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         '前回までの終了状況を保存
         gobjCommDB.Xml初期設定.Xml担当者 = Format(glngIni担当者, "00000")
         gobjCommDB.Xml初期設定.Xml担当Level = Format(gintIni担当Level, "0")
@@ -273,7 +273,7 @@ Partial Public Class FrmLP2548
     '-------------------------------------------------------------------------------
     ' フォームロード
     '-------------------------------------------------------------------------------
-    Private Sub frmMT2540_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FrmLP2548_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
 
         Dim Revalue As Boolean
@@ -346,7 +346,7 @@ Partial Public Class FrmLP2548
 
     End Sub
 
-    Private Sub frmMT2540_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub FrmLP2548_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         CntHP.mcntHP_Disp()                 'ヘッダーパネルコントロール表示
 
@@ -424,7 +424,7 @@ Partial Public Class FrmLP2548
     '-------------------------------------------------------------------------------
     ' キー操作による順方向・逆方向の移動
     '-------------------------------------------------------------------------------
-    Private Sub frmMT2540_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub FrmLP2548_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.ShiftKey                                          'シフトキー (sh)
                 CntFP.cntsubFP_Disp(2)
@@ -447,7 +447,7 @@ Partial Public Class FrmLP2548
         End Select
     End Sub
 
-    Private Sub frmMT2540_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub FrmLP2548_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(1)                                  'シフトキーを離したときの処理
         End If
@@ -474,7 +474,7 @@ Partial Public Class FrmLP2548
     End Sub
 
 
-    Private Sub HeddaControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
+    Private Sub HeaderControl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
                                                                     Handles txt基準日.GotFocus, btn選択_店舗.GotFocus
         ' The flag keeps the current guide message for one focus change only, then clears itself.
         If gblnFlgGuidMsg残す Then
@@ -488,7 +488,7 @@ Partial Public Class FrmLP2548
 
     End Sub
 
-    Private Sub HeddaControl_GotFocus_3(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub HeaderControl_GotFocus_3(ByVal sender As Object, ByVal e As System.EventArgs)
         If gblnFlgGuidMsg残す Then
             gblnFlgGuidMsg残す = False
             Exit Sub

@@ -12,7 +12,7 @@ Public Class FrmLP2548_設定
     Private Const F中止 As Integer = 3
     Private Const F実行 As Integer = 12
 
-    Private Sub frmMT2540_設定_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub FrmLP2548_設定_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim intCNT As Integer
 
         ' ﾍｯﾀﾞｰ初期処理
@@ -55,7 +55,7 @@ Public Class FrmLP2548_設定
     End Sub
 
     'KeyPromaryプロパティで入力をフォームで受け取るように設定必要
-    Private Sub frmMT2540_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub FrmLP2548_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         ' KeyPreview must be on for the form to receive these keys. F1 maps to 1 and F12 to 12,
         ' matching the F終了, F中止 and F実行 constants.

@@ -20,7 +20,7 @@ Public Class RptLP2548_Out
     ''' DataInitialize runs once, before the first FetchData, so the field list must be built here
     ''' before any row sets a value. The header values set below stay the same for the whole print.
     ''' </summary>
-    Private Sub RptLP2547_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
+    Private Sub RptLP2548_Out_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
         'サブレポートタイトルセット
         Call SubTitle_Set()
 
@@ -79,7 +79,7 @@ Public Class RptLP2548_Out
     ''' FetchData is called once per detail row. It is bound through its Handles clause, so the
     ''' method name does not affect which event it serves.
     ''' </summary>
-    Private Sub RptLP2547_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptLP2548_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         ' mintI is the index of the next row. It reaches the row count once every row is printed,
         ' and at that point EOF ends the detail loop. With an empty table, the first fetch already
@@ -247,7 +247,7 @@ Public Class RptLP2548_Out
 
     End Sub
 
-#Region " ActiveReports Designer 生成コード (RptLP2547Out)"
+#Region " ActiveReports Designer 生成コード (RptLP2548Out)"
 
     ''' <summary>
     ''' Field initializers such as the row count run before InitializeReport, as part of building
