@@ -219,11 +219,11 @@ Partial Public Class FrmLP2548
     ''' </remarks>
     ''' <history>
     ''' </history>
-    Private Function FncExecl_Syori_main() As Boolean
+    Private Function FncExcel_Syori_main() As Boolean
         '/********************************************************************/
         '/*   戻り値                                                         */
         '/********************************************************************/
-        FncExecl_Syori_main = True
+        FncExcel_Syori_main = True
 
         '/********************************************************************/
         '/*   データ取得                                                     */
@@ -275,7 +275,7 @@ Partial Public Class FrmLP2548
                 Catch excThrow As System.Exception
                     MsgBox("書出ＥＸＣＥＬファイルは使用中です。")
                     ' The function returns False, but it does not stop here.
-                    FncExecl_Syori_main = False
+                    FncExcel_Syori_main = False
                 End Try
             Else
                 ExcelBook.Save(gobjCommDB.mstrCSV_Write_File_Name)
@@ -308,7 +308,7 @@ Partial Public Class FrmLP2548
                 Catch excpThrow As System.Exception
                     MsgBox("書出ＥＸＣＥＬファイルは使用中です。")
 
-                    FncExecl_Syori_main = False
+                    FncExcel_Syori_main = False
                 End Try
             Else
                 System.IO.File.Copy(gstrWork_File, gstrTS_File)

@@ -484,7 +484,7 @@ Partial Public Class FrmLP2548
     ''' <summary>
     ''' Returns the write status: 0 is success, and anything else is an error the caller ends on.
     ''' </summary>
-    Private Function FncExeclFile_Out() As Integer
+    Private Function FncExcelFile_Out() As Integer
 
         '------------------------------------------------------------------------------------------------------------------------------------------------------'
         '   機能：Execlファイル出力処理
@@ -563,7 +563,7 @@ Partial Public Class FrmLP2548
         End Select
 
         '戻り値セット
-        FncExeclFile_Out = gobjCommDB.mintCSV_Write_Status
+        FncExcelFile_Out = gobjCommDB.mintCSV_Write_Status
 
     End Function
 

@@ -78,7 +78,7 @@ Partial Public Class FrmLP2548
 
         If objFrm集計明細.gblnCancel = False Then
             'データテーブルからデータ設定
-            Call SubdtbData_To_gdtbSyihn(objFrm集計明細.gudtOutTable_1)
+            Call SubdtbData_To_gdtbSyohn(objFrm集計明細.gudtOutTable_1)
         Else
             Fnc商品原価取得 = False
         End If
@@ -121,7 +121,7 @@ Partial Public Class FrmLP2548
     '　引数：イン／アウトテーブル（指定フィールド分）
     '  戻値：なし
     '-------------------------------------------------------------------------------
-    Private Sub SubdtbData_To_gdtbSyihn(ByVal dtbTable As DataTable)
+    Private Sub SubdtbData_To_gdtbSyohn(ByVal dtbTable As DataTable)
 
         Dim dtRow As DataRow
         Dim i As Integer
@@ -533,9 +533,9 @@ Partial Public Class FrmLP2548
                     '該当データーを各シートに展開する
                     If Fncデーター取得処理() = True Then
                         '各種ＥＸＣＥＬファイル出力 
-                        If FncExeclFile_Out() = 0 Then
+                        If FncExcelFile_Out() = 0 Then
 
-                            If FncExecl_Syori_main() = True Then
+                            If FncExcel_Syori_main() = True Then
 
                                 ' The result message is shown through panel mode 5, the same
                                 ' mode used by the error check.

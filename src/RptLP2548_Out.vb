@@ -12,7 +12,7 @@ Public Class RptLP2548_Out
     ''' before New is called. Rows added later are not printed. The same count becomes the
     ''' progress-bar maximum in DataInitialize.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count
     Dim RowM As DataRow
     ''' <summary>The group header's height from the layout, given back after an empty heading.</summary>
     Dim msngGrpH1Height As Single
@@ -72,7 +72,7 @@ Public Class RptLP2548_Out
         Me.Fields.Item("TITLE").Value = gHeaderTitle
 
         'プログレスバー
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
     End Sub
 
     ''' <summary>
@@ -84,7 +84,7 @@ Public Class RptLP2548_Out
         ' mintI is the index of the next row. It reaches the row count once every row is printed,
         ' and at that point EOF ends the detail loop. With an empty table, the first fetch already
         ' sets EOF and no detail row prints.
-        If Me.mintI > Me.mintDitailMax - 1 Then
+        If Me.mintI > Me.mintDetailMax - 1 Then
             eArgs.EOF() = True
         Else
             '帳票ソースのフィールドが提供されます
