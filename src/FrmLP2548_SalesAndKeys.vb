@@ -2,8 +2,8 @@ Option Strict On
 Option Explicit On
 
 Imports System.Data.OracleClient
-Imports ActiveReports
-Imports ActiveReports.Export
+Imports DataDynamics.ActiveReports
+Imports DataDynamics.ActiveReports.Export
 
 Imports cls共通処理
 
