@@ -16,13 +16,12 @@ Partial Public Class FrmLP2548
     '   機能：ラジオボックス項目Data定義変換処理
     '   備考：MDB側から読み込む
     '******************************************************************************
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         ' Element 0 of strData is not read, and the array must have at least 39 elements. CInt and
         ' CBool throw on text they cannot convert.
-        Dim intIndex As Integer = intI
         gudtラジオボックス項目Data(intIndex).mintFlag = CInt(strData(1))               'フラグ
-        gudtラジオボックス項目Data(intIndex).mstrGbxNm = CStr(strData(2))            '項目名
+        gudtラジオボックス項目Data(intIndex).mstrGbxNm = strData(2)            '項目名
         gudtラジオボックス項目Data(intIndex).mintLocationX = CInt(strData(3))           'X座標
         gudtラジオボックス項目Data(intIndex).mintLocationY = CInt(strData(4))           'Y座標
         gudtラジオボックス項目Data(intIndex).mintSizeWidth = CInt(strData(5))          '幅
@@ -31,49 +30,49 @@ Partial Public Class FrmLP2548
         gudtラジオボックス項目Data(intIndex).mblnchkNm1Flag = CBool(strData(7))          'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm1_X = CInt(strData(8))             'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm1_Y = CInt(strData(9))             'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm1 = CStr(strData(10)).Trim   '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm1 = strData(10).Trim   '項目名
 
         'ラジオボックス2項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm2Flag = CBool(strData(11))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm2_X = CInt(strData(12))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm2_Y = CInt(strData(13))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm2 = CStr(strData(14)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm2 = strData(14).Trim  '項目名
 
         'ラジオボックス3項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm3Flag = CBool(strData(15))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm3_X = CInt(strData(16))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm3_Y = CInt(strData(17))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm3 = CStr(strData(18)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm3 = strData(18).Trim  '項目名
 
         'ラジオボックス4項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm4Flag = CBool(strData(19))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm4_X = CInt(strData(20))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm4_Y = CInt(strData(21))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm4 = CStr(strData(22)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm4 = strData(22).Trim  '項目名
 
         'ラジオボックス5項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm5Flag = CBool(strData(23))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm5_X = CInt(strData(24))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm5_Y = CInt(strData(25))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm5 = CStr(strData(26)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm5 = strData(26).Trim  '項目名
 
         'ラジオボックス6項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm6Flag = CBool(strData(27))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm6_X = CInt(strData(28))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm6_Y = CInt(strData(29))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm6 = CStr(strData(30)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm6 = strData(30).Trim  '項目名
 
         'ラジオボックス7項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm7Flag = CBool(strData(31))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm7_X = CInt(strData(32))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm7_Y = CInt(strData(33))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm7 = CStr(strData(34)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm7 = strData(34).Trim  '項目名
 
         'ラジオボックス8項目
         gudtラジオボックス項目Data(intIndex).mblnchkNm8Flag = CBool(strData(35))         'フラグ
         gudtラジオボックス項目Data(intIndex).mintchkNm8_X = CInt(strData(36))            'X座標
         gudtラジオボックス項目Data(intIndex).mintchkNm8_Y = CInt(strData(37))            'Y座標
-        gudtラジオボックス項目Data(intIndex).mstrchkNm8 = CStr(strData(38)).Trim  '項目名
+        gudtラジオボックス項目Data(intIndex).mstrchkNm8 = strData(38).Trim  '項目名
 
     End Sub
 
@@ -81,12 +80,11 @@ Partial Public Class FrmLP2548
     '   機能：各項目Data定義変換処理
     '   備考：MDB側から読み込む
     '******************************************************************************
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
         ' Element 0 is not read, and at least 19 elements are needed. A field that CInt or CLng
         ' cannot convert throws.
-        Dim intIndex As Integer = intI
-        gudt項目Data(intIndex).mstrName = CStr(strData(1))                '項目名
+        gudt項目Data(intIndex).mstrName = strData(1)                '項目名
         gudt項目Data(intIndex).mintFlag = CInt(strData(2))                '型区分
         gudt項目Data(intIndex).mintKey = CInt(strData(3))                  'キー種別
         gudt項目Data(intIndex).mintPosX = CInt(strData(4))                    'X座標
@@ -96,7 +94,7 @@ Partial Public Class FrmLP2548
         gudt項目Data(intIndex).mintHome = CInt(strData(8))                'ホーム
         gudt項目Data(intIndex).mintOrder = CInt(strData(9))                   '条件順
         gudt項目Data(intIndex).mintNoteFlag = CInt(strData(10))            'ノート表指定
-        gudt項目Data(intIndex).mstrNoteContents = CStr(strData(11))      'ノート表表示内容
+        gudt項目Data(intIndex).mstrNoteContents = strData(11)      'ノート表表示内容
         '1:テキストにすると半角変換　2:テキストにしても半角変換しない
         If gudt項目Data(intIndex).mintFlag = 1 Then
             gudt項目Data(intIndex).mintToTxtFlag = CInt(strData(12))       'テキストにすると半角変換
@@ -105,9 +103,9 @@ Partial Public Class FrmLP2548
         End If
 
         '日付用、GRCD、SHCD用
-        If intI = 16 Then
-            gudt項目Data(intIndex).mstrInitFrom = CStr(strData(13))         '初期入力データ(FROM)
-            gudt項目Data(intIndex).mstrInitTo = CStr(strData(14)).Trim      '初期入力データ(TO)
+        If intIndex = 16 Then
+            gudt項目Data(intIndex).mstrInitFrom = strData(13)         '初期入力データ(FROM)
+            gudt項目Data(intIndex).mstrInitTo = strData(14).Trim      '初期入力データ(TO)
             'その他
         Else
             gudt項目Data(intIndex).mlngInitFrom = CLng(strData(13))         '初期入力データ(FROM)
@@ -116,8 +114,8 @@ Partial Public Class FrmLP2548
 
         gudt項目Data(intIndex).mintNnsMaxByte = CInt(strData(15))         '入力可能最大バイト数
         gudt項目Data(intIndex).mintCopyFlag = CInt(strData(16))           'コンボボックスコピー可、否
-        gudt項目Data(intIndex).mstrMemo1 = CStr(strData(17))           '項目間メモ1
-        gudt項目Data(intIndex).mstrMemo2 = CStr(strData(18))           '項目間メモ2
+        gudt項目Data(intIndex).mstrMemo1 = strData(17)           '項目間メモ1
+        gudt項目Data(intIndex).mstrMemo2 = strData(18)           '項目間メモ2
 
     End Sub
 

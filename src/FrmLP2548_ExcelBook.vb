@@ -157,7 +157,7 @@ Partial Public Class FrmLP2548
         Dim objRow As DataRow
         Dim objFind As DataRow
         Dim objFindObj(0) As Object
-        Dim lngMax As Integer
+        Dim intFRKUBN As Integer
         'データ件数分処理
 
         For intRow = 0 To dtbTable.Rows.Count - 1
@@ -165,8 +165,8 @@ Partial Public Class FrmLP2548
             objRow = dtbTable.Rows(intRow)
             ' Only GFRKUBN 5 is applied, and all other values are skipped. CInt and CDec throw on
             ' DBNull, so a null GFRKUBN or FUR_O_UKEI stops the whole pass.
-            lngMax = CInt(objRow("GFRKUBN"))
-            Select Case lngMax
+            intFRKUBN = CInt(objRow("GFRKUBN"))
+            Select Case intFRKUBN
                 Case 5
                     objFindObj(0) = 2    ' 金額(−)
                     objFind = gdtbMain.Rows.Find(objFindObj)

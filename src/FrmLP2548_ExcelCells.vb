@@ -16,8 +16,6 @@ Partial Public Class FrmLP2548
     ''' </summary>
     Private Sub Subロウ名称設定()
 
-        Dim intI As Integer = 0
-
         With ExcelBook.Sheets(0)
 
             .Cell((gintRow_Pos + 2), 0).SetValue("売上")
@@ -495,8 +493,6 @@ Partial Public Class FrmLP2548
         '   備考：
         '------------------------------------------------------------------------------------------------------------------------------------------------------'
 
-        Dim strDatabaceName As String
-
         ' EXECLファイル出力処理（共通関数）セット
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "Execl書出し"
         gobjCommDB.mstrCSV_Write_Path = gudt帳票ヘッダー項目Data(4).mstrHeaderNm1
@@ -508,9 +504,6 @@ Partial Public Class FrmLP2548
 
         ' EXECLファイル出力処理（共通関数）起動
         gobjCommDB.pfcCSV_Write_Main()
-
-        ' EXECLファイル出力処理（ファイルパス・ファイル名）退避
-        strDatabaceName = gobjCommDB.mstrCSV_Write_File_Name
 
         ' 1 and other non-zero codes show stored messages 21 and 20, and 2 means the chosen name
         ' did not end in .XLS.

@@ -511,7 +511,6 @@ Fnc本年取得_Err:
 
     'ＰＤＦ出力
     Private Function FncPDFFile_Out() As Integer
-        Dim strOut_file_name As String
         Dim W_Flg As Integer
 
         With gobjCommDB
@@ -521,7 +520,6 @@ Fnc本年取得_Err:
             .mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"                        ' 表示されるファイルタイプ(ワイルドカード)
             .mstrCSV_Write_Filter_Chk = ".PDF"                        ' 表示されるファイルタイプ(厳密)
             .pfcCSV_Write_Main()                                                               'ファイル作成/表示
-            strOut_file_name = .mstrCSV_Write_File_Name  ' 出力ファイル名
             W_Flg = .mintCSV_Write_Status           ' 処理結果ステータス
             '処理結果による分岐(メッセージを表示)
             Select Case W_Flg

@@ -467,9 +467,7 @@ Partial Public Class FrmLP2548
     '　戻値：なし
     '-------------------------------------------------------------------------------
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
-        Dim intCnt As Integer
         Dim mFrm As New mFrmRptPrint
-        intCnt = 0
 
 
         Select Case e
@@ -591,14 +589,10 @@ Partial Public Class FrmLP2548
     Private Sub subHome_Key_Down(ByVal intHome As Integer)
 
         Dim mFrm As frmMASTER_GET.mfrmMASTER_GET = gFrmMs_Get                               'マスター選択子フォーム
-        Dim mstrKey_Value As String = ""                                'キー値
-        Dim mstrKey_Name As String = ""
         Dim intMasterKbn As Integer
 
         intMasterKbn = 30
 
-        mstrKey_Value = ""                                '選択キー値
-        mstrKey_Name = ""
         With mFrm
             .mblnInCond1_Flag = False                      '検索条件１指定有（True:有り,False;無し）
             .mstrInCond1_Name = ""

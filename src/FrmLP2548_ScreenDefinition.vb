@@ -246,7 +246,6 @@ Partial Public Class FrmLP2548
     Private Sub subＣｏｍｍａｎｄ項目定義変換処理(ByVal strData() As String)
 
         Dim intI As Integer = 0
-        Dim wintJ As Integer = 0
         For intI = 0 To strData.GetUpperBound(0)
 
             Select Case intI
@@ -268,99 +267,97 @@ Partial Public Class FrmLP2548
     ''' Reads elements 1 to 30 with no length check. A row that splits into fewer than 31 elements
     ''' throws IndexOutOfRangeException. Values are stored untrimmed, unlike the check box names.
     ''' </summary>
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim wintJ As Integer = intI
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
 
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm1 = strData(1)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm2 = strData(2)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm3 = strData(3)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm4 = strData(4)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm5 = strData(5)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm6 = strData(6)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm7 = strData(7)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm8 = strData(8)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm9 = strData(9)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm10 = strData(10)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm11 = strData(11)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm12 = strData(12)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm13 = strData(13)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm14 = strData(14)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm15 = strData(15)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm16 = strData(16)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm17 = strData(17)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm18 = strData(18)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm19 = strData(19)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm20 = strData(20)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm21 = strData(21)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm22 = strData(22)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm23 = strData(23)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm24 = strData(24)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm25 = strData(25)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm26 = strData(26)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm27 = strData(27)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm28 = strData(28)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm29 = strData(29)
-        gudt帳票ヘッダー項目Data(wintJ).mstrHeaderNm30 = strData(30)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1 = strData(1)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2 = strData(2)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm3 = strData(3)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm4 = strData(4)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm5 = strData(5)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm6 = strData(6)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm7 = strData(7)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm8 = strData(8)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm9 = strData(9)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm10 = strData(10)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm11 = strData(11)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm12 = strData(12)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm13 = strData(13)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm14 = strData(14)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm15 = strData(15)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm16 = strData(16)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm17 = strData(17)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm18 = strData(18)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm19 = strData(19)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm20 = strData(20)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm21 = strData(21)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm22 = strData(22)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm23 = strData(23)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm24 = strData(24)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm25 = strData(25)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm26 = strData(26)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm27 = strData(27)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm28 = strData(28)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm29 = strData(29)
+        gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm30 = strData(30)
     End Sub
 
     ''' <summary>
     ''' Box k starts at element 7 + 4 × (k − 1). For example, box 8 has its flag at 35 and its name
     ''' at 38. Any row shorter than 39 elements throws IndexOutOfRangeException.
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim wintJ As Integer = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
         ' CInt throws InvalidCastException on text that is not numeric, so padded numbers like
         ' "0220" are fine but a blank column is not.
-        gudtチェックボックス項目Data(wintJ).mintFlag = CInt(strData(1))
-        gudtチェックボックス項目Data(wintJ).mstrGbxNm = strData(2)
-        gudtチェックボックス項目Data(wintJ).mintLocationX = CInt(strData(3))
-        gudtチェックボックス項目Data(wintJ).mintLocationY = CInt(strData(4))
-        gudtチェックボックス項目Data(wintJ).mintSizeWidth = CInt(strData(5))
-        gudtチェックボックス項目Data(wintJ).mintSizeHeight = CInt(strData(6))
+        gudtチェックボックス項目Data(intIndex).mintFlag = CInt(strData(1))
+        gudtチェックボックス項目Data(intIndex).mstrGbxNm = strData(2)
+        gudtチェックボックス項目Data(intIndex).mintLocationX = CInt(strData(3))
+        gudtチェックボックス項目Data(intIndex).mintLocationY = CInt(strData(4))
+        gudtチェックボックス項目Data(intIndex).mintSizeWidth = CInt(strData(5))
+        gudtチェックボックス項目Data(intIndex).mintSizeHeight = CInt(strData(6))
 
         ' CBool on "0" gives False and on any other number gives True. Non-numeric text other than
         ' True or False throws.
-        gudtチェックボックス項目Data(wintJ).mblnchkNm1Flag = CBool(strData(7))
-        gudtチェックボックス項目Data(wintJ).mintchkNm1_X = CInt(strData(8))
-        gudtチェックボックス項目Data(wintJ).mintchkNm1_Y = CInt(strData(9))
+        gudtチェックボックス項目Data(intIndex).mblnchkNm1Flag = CBool(strData(7))
+        gudtチェックボックス項目Data(intIndex).mintchkNm1_X = CInt(strData(8))
+        gudtチェックボックス項目Data(intIndex).mintchkNm1_Y = CInt(strData(9))
         ' Only the names are trimmed. The fixed-width padding in the settings string is kept out
         ' of the label text.
-        gudtチェックボックス項目Data(wintJ).mstrchkNm1 = strData(10).Trim
+        gudtチェックボックス項目Data(intIndex).mstrchkNm1 = strData(10).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm2Flag = CBool(strData(11))
-        gudtチェックボックス項目Data(wintJ).mintchkNm2_X = CInt(strData(12))
-        gudtチェックボックス項目Data(wintJ).mintchkNm2_Y = CInt(strData(13))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm2 = strData(14).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm2Flag = CBool(strData(11))
+        gudtチェックボックス項目Data(intIndex).mintchkNm2_X = CInt(strData(12))
+        gudtチェックボックス項目Data(intIndex).mintchkNm2_Y = CInt(strData(13))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm2 = strData(14).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm3Flag = CBool(strData(15))
-        gudtチェックボックス項目Data(wintJ).mintchkNm3_X = CInt(strData(16))
-        gudtチェックボックス項目Data(wintJ).mintchkNm3_Y = CInt(strData(17))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm3 = strData(18).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm3Flag = CBool(strData(15))
+        gudtチェックボックス項目Data(intIndex).mintchkNm3_X = CInt(strData(16))
+        gudtチェックボックス項目Data(intIndex).mintchkNm3_Y = CInt(strData(17))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm3 = strData(18).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm4Flag = CBool(strData(19))
-        gudtチェックボックス項目Data(wintJ).mintchkNm4_X = CInt(strData(20))
-        gudtチェックボックス項目Data(wintJ).mintchkNm4_Y = CInt(strData(21))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm4 = strData(22).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm4Flag = CBool(strData(19))
+        gudtチェックボックス項目Data(intIndex).mintchkNm4_X = CInt(strData(20))
+        gudtチェックボックス項目Data(intIndex).mintchkNm4_Y = CInt(strData(21))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm4 = strData(22).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm5Flag = CBool(strData(23))
-        gudtチェックボックス項目Data(wintJ).mintchkNm5_X = CInt(strData(24))
-        gudtチェックボックス項目Data(wintJ).mintchkNm5_Y = CInt(strData(25))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm5 = strData(26).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm5Flag = CBool(strData(23))
+        gudtチェックボックス項目Data(intIndex).mintchkNm5_X = CInt(strData(24))
+        gudtチェックボックス項目Data(intIndex).mintchkNm5_Y = CInt(strData(25))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm5 = strData(26).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm6Flag = CBool(strData(27))
-        gudtチェックボックス項目Data(wintJ).mintchkNm6_X = CInt(strData(28))
-        gudtチェックボックス項目Data(wintJ).mintchkNm6_Y = CInt(strData(29))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm6 = strData(30).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm6Flag = CBool(strData(27))
+        gudtチェックボックス項目Data(intIndex).mintchkNm6_X = CInt(strData(28))
+        gudtチェックボックス項目Data(intIndex).mintchkNm6_Y = CInt(strData(29))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm6 = strData(30).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm7Flag = CBool(strData(31))
-        gudtチェックボックス項目Data(wintJ).mintchkNm7_X = CInt(strData(32))
-        gudtチェックボックス項目Data(wintJ).mintchkNm7_Y = CInt(strData(33))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm7 = strData(34).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm7Flag = CBool(strData(31))
+        gudtチェックボックス項目Data(intIndex).mintchkNm7_X = CInt(strData(32))
+        gudtチェックボックス項目Data(intIndex).mintchkNm7_Y = CInt(strData(33))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm7 = strData(34).Trim
 
-        gudtチェックボックス項目Data(wintJ).mblnchkNm8Flag = CBool(strData(35))
-        gudtチェックボックス項目Data(wintJ).mintchkNm8_X = CInt(strData(36))
-        gudtチェックボックス項目Data(wintJ).mintchkNm8_Y = CInt(strData(37))
-        gudtチェックボックス項目Data(wintJ).mstrchkNm8 = strData(38).Trim
+        gudtチェックボックス項目Data(intIndex).mblnchkNm8Flag = CBool(strData(35))
+        gudtチェックボックス項目Data(intIndex).mintchkNm8_X = CInt(strData(36))
+        gudtチェックボックス項目Data(intIndex).mintchkNm8_Y = CInt(strData(37))
+        gudtチェックボックス項目Data(intIndex).mstrchkNm8 = strData(38).Trim
     End Sub
 
 End Class

@@ -386,7 +386,6 @@ FncExit:
 		Dim intValue As Integer
 		Dim longValue As Long
 		Dim aryKey(1) As Object
-		Dim drwData As DataRow
 		Dim drwData_Syohn As DataRow
 		Dim decDKin As Decimal
 		
@@ -583,7 +582,6 @@ FncExit:
 		Dim intValue As Integer
 		Dim longValue As Long
 		Dim aryKey(1) As Object
-		Dim drwData As DataRow
 		Dim drwData_Syohn As DataRow
 		Dim decDKin As Decimal
 		

@@ -6,7 +6,6 @@ Public Class RptLP2548_Out
     Inherits DataDynamics.ActiveReports.ActiveReport
 
     Dim mintI As Integer = 0
-    Dim i As Integer = 1
     ''' <summary>
     ''' The row count is read once, when the report object is built, so gdtbMain must be filled
     ''' before New is called. Rows added later are not printed. The same count becomes the
@@ -61,7 +60,6 @@ Public Class RptLP2548_Out
         Me.Fields.Add("URKEIZ3")    '売上粗利益　税込
         Me.Fields.Add("URKEIZ3H")   '売上粗利益　　税込
 
-        i = 0
         ' The program ID, version, sequence, print time and title are set once and then repeat on
         ' every page.
         Me.Fields.Item("PGMID").Value = gstrPGMID
