@@ -20,7 +20,7 @@ Partial Public Class FrmLP2548
     ''' <summary>
     ''' Holds indexes 0..24; only 1..24 are used, one per function key.
     ''' </summary>
-    Private mblnFkeyUse(24) As Boolean     'Fキー使用可不可(True or False) 
+    Private mblnFkeyUse(C_MAX_Fkey) As Boolean     'Fキー使用可不可(True or False) 
     'キャンセルボタン（又はファンクションキー）押下フラグ　True:押下
     Private mblnChk_Cancel As Boolean
     'ERROR 発生フラグ  True:発生
@@ -28,7 +28,7 @@ Partial Public Class FrmLP2548
     'Upキーフラグ  True:UpKey
     Private mblnFlgUpKey As Boolean
     'キーコントロールのポインタ
-    Private mctrlKey(99) As Control
+    Private mctrlKey(C_MAX_項目) As Control
     'ダブりアクションの防止用
     Private mblnDoubleAction As Boolean = False
 
@@ -366,7 +366,7 @@ Partial Public Class FrmLP2548
         Dim intI As Integer
 
         ' Index 0 is never sent to the panel.
-        For intI = 1 To 24                          'ファンクションキー名セット
+        For intI = 1 To C_MAX_Fkey                  'ファンクションキー名セット
             CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
         Next
 
@@ -380,15 +380,15 @@ Partial Public Class FrmLP2548
         subInit_Control()
 
         '終了、クリアと出力(表示・即印字・ＰＤＦ・EXECL)
-        mblnFkeyUse(1) = True   '終了
-        mblnFkeyUse(3) = True   'クリア
-        mblnFkeyUse(5) = True   '表示
-        mblnFkeyUse(6) = True   '即印字
-        mblnFkeyUse(7) = True   'ＰＤＦ
-        mblnFkeyUse(8) = True   '一覧
-        mblnFkeyUse(12) = False  '項目
-        mblnFkeyUse(13) = False
-        mblnFkeyUse(17) = True   '設定
+        mblnFkeyUse(C_F終了) = True   '終了
+        mblnFkeyUse(C_F中止) = True   'クリア
+        mblnFkeyUse(C_F印刷) = True   '表示
+        mblnFkeyUse(C_F即印刷) = True   '即印字
+        mblnFkeyUse(C_FＰＤＦ) = True   'ＰＤＦ
+        mblnFkeyUse(C_FEXCEL) = True   '一覧
+        mblnFkeyUse(C_F実行) = False  '項目
+        mblnFkeyUse(C_F担当) = False
+        mblnFkeyUse(C_F設定) = True   '設定
         subFkey_Function()
         mblnChk_Cancel = False
     End Sub
@@ -466,7 +466,7 @@ Partial Public Class FrmLP2548
         Else
             ' Function keys 1 (終了), 3 (クリア) and 13 switch off the NnsTextBox exit check and set
             ' the cancel flag; a False event turns the check back on.
-            If intI = 1 Or intI = 3 Or intI = 13 Then
+            If intI = C_F終了 Or intI = C_F中止 Or intI = C_F担当 Then
                 NnsTextBox.NnsTextBox.NnsExitCheckSh = False
                 mblnChk_Cancel = True
             End If
@@ -481,8 +481,8 @@ Partial Public Class FrmLP2548
             gblnFlgGuidMsg残す = False
             Exit Sub
         End If
-        ' The control's Tag must be a numeric string indexing gudt項目Data: txt基準日 uses 9, the store
-        ' button uses 1.
+        ' The control's Tag must be a number indexing gudt項目Data: subInit_Form gives txt基準日
+        ' C_日付, and the store button's designer Tag "1" is C_店舗.
         CntFP.mcntFPstrMsg = gudt項目Data(CInt(CType(sender, Control).Tag)).mstrMemo1
         CntFP.cntsubFP_Disp(5)
 
@@ -525,7 +525,7 @@ Partial Public Class FrmLP2548
         Tagnum = CType(sender, Control).Tag
 
         Select Case Tagnum
-            Case 1
+            Case C_店舗
                 Sub店舗自由選択()
                 ' The count comes from the selection just made, e.g. 12 stores shows "12件".
                 lbl選択件数_店舗.Text = gudt検索条件.intTenpo_Sel.ToString & "件"

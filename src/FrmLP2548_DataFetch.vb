@@ -103,7 +103,7 @@ Partial Public Class FrmLP2548
         End If
 
         '日付用、GRCD、SHCD用
-        If intIndex = 16 Then
+        If intIndex = C_品番 Then
             gudt項目Data(intIndex).mstrInitFrom = strData(13)         '初期入力データ(FROM)
             gudt項目Data(intIndex).mstrInitTo = strData(14).Trim      '初期入力データ(TO)
             'その他

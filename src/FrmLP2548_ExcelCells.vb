@@ -495,7 +495,7 @@ Partial Public Class FrmLP2548
 
         ' EXECLファイル出力処理（共通関数）セット
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "Execl書出し"
-        gobjCommDB.mstrCSV_Write_Path = gudt帳票ヘッダー項目Data(4).mstrHeaderNm1
+        gobjCommDB.mstrCSV_Write_Path = gudt帳票ヘッダー項目Data(C_ヘッダー4).mstrHeaderNm1
         ' Full-width and half-width spaces are removed from the title. A title "月次 損益" with
         ' program ID X gives "月次損益_X.xls".
         gobjCommDB.mstrCSV_Write_Name = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "_" & gstrPGMID & ".xls"

@@ -402,7 +402,7 @@ Partial Public Class FrmLP2548
             .mcntFPcolFColor(17) = Color.Black
 
             ' The caller's array must reach index 24. Index 0 is enabled above but never copied.
-            For Ctr = 1 To 24
+            For Ctr = 1 To C_MAX_Fkey
                 blnFkeyUse(Ctr) = .mcntFPintF_FUNC(Ctr)
             Next
 
@@ -449,7 +449,7 @@ Partial Public Class FrmLP2548
         End With
 
         With Me
-            .txt基準日.Tag = 3
+            .txt基準日.Tag = C_日付
         End With
 
     End Sub
@@ -535,7 +535,7 @@ Partial Public Class FrmLP2548
                 ' The box is written as yyyy/MM/dd, the same shape the calendar parser above
                 ' expects on the next open.
                 txt基準日.Text = Format(dtmOutdate, "yyyy/MM/dd")
-                If gudt項目Data(3).mintCopyFlag = 1 Then
+                If gudt項目Data(C_日付).mintCopyFlag = 1 Then
                 End If
                 ' Focusing the box first gives SelectNextControl a known starting point, so focus
                 ' moves to the control after it.

@@ -473,11 +473,11 @@ Fnc本年取得_Err:
 
         With gFrm店舗選択
             .gobjcommDB = gobjCommDB
-            .mint店舗選択 = gudt項目Data(1).mintFlag
+            .mint店舗選択 = gudt項目Data(C_店舗).mintFlag
             ' Strips "*" and ":" from the item caption. For example "店舗*:" becomes "店舗".
-            .mstr名称 = Replace(Replace(gudt項目Data(1).mstrName, "*", ""), ":", "")
-            .mintTenpo_S = gudt項目Data(1).mlngInitFrom
-            .mintTenpo_E = gudt項目Data(1).mlngInitTo
+            .mstr名称 = Replace(Replace(gudt項目Data(C_店舗).mstrName, "*", ""), ":", "")
+            .mintTenpo_S = gudt項目Data(C_店舗).mlngInitFrom
+            .mintTenpo_E = gudt項目Data(C_店舗).mlngInitTo
             ' The count is reset before the dialog opens. A cancelled dialog therefore leaves it
             ' at 0, and the old strTENPO_CD is then ignored by the filters.
             gudt検索条件.intTenpo_Sel = 0

@@ -472,11 +472,11 @@ Partial Public Class FrmLP2548
 
         Select Case e
 
-            Case 1
+            Case C_F終了
                 '終了
                 Call Me.Close()
 
-            Case 3                  '取消
+            Case C_F中止            '取消
                 Call sub画面初期化()
 
                 ' The message is cleared before the redraw so an old result does not stay on
@@ -485,7 +485,7 @@ Partial Public Class FrmLP2548
                 CntFP.cntsubFP_Disp(5)
                 Call subSetFocus_KeyControl()
 
-            Case 5
+            Case C_F印刷
                 ''実行条件チェック
                 If Fnc実行条件チェック() = True Then
 
@@ -500,7 +500,7 @@ Partial Public Class FrmLP2548
 
                 End If
 
-            Case 6
+            Case C_F即印刷
                 ''実行条件チェック
                 If Fnc実行条件チェック() = True Then
                     If Fncデーター取得処理() = True Then
@@ -510,7 +510,7 @@ Partial Public Class FrmLP2548
                         mFrm = Nothing
                     End If
                 End If
-            Case 7
+            Case C_FＰＤＦ
                 '実行条件チェック
                 If Fnc実行条件チェック() = True Then
                     '該当データーを各シートに展開する
@@ -525,7 +525,7 @@ Partial Public Class FrmLP2548
                         End If
                     End If
                 End If
-            Case 8
+            Case C_FEXCEL
                 '実行条件チェック
                 If Fnc実行条件チェック() = True Then
                     '該当データーを各シートに展開する
@@ -546,7 +546,7 @@ Partial Public Class FrmLP2548
                         End If
                     End If
                 End If
-            Case 17                 '設定
+            Case C_F設定            '設定
                 Dim frm設定 As New FrmLP2548_設定
                 frm設定.ShowDialog()
                 frm設定.Dispose()

@@ -121,115 +121,115 @@ Partial Public Class FrmLP2548
 
         ' The second argument is the slot in gudt項目Data that receives the row.
         wstrData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(wstrData, 1)
+        Call sub各項目定義変換処理(wstrData, C_店舗)
 
         wstrData = Split(mXml画面定義.Xml年月, ",")
-        Call sub各項目定義変換処理(wstrData, 2)
+        Call sub各項目定義変換処理(wstrData, C_年月)
 
         wstrData = Split(mXml画面定義.Xml日付, ",")
-        Call sub各項目定義変換処理(wstrData, 3)
+        Call sub各項目定義変換処理(wstrData, C_日付)
 
         wstrData = Split(mXml画面定義.Xml大分類, ",")
-        Call sub各項目定義変換処理(wstrData, 4)
+        Call sub各項目定義変換処理(wstrData, C_大分)
 
         wstrData = Split(mXml画面定義.Xml分類, ",")
-        Call sub各項目定義変換処理(wstrData, 5)
+        Call sub各項目定義変換処理(wstrData, C_分類)
 
         wstrData = Split(mXml画面定義.Xml部門, ",")
-        Call sub各項目定義変換処理(wstrData, 6)
+        Call sub各項目定義変換処理(wstrData, C_部門)
 
         wstrData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(wstrData, 7)
+        Call sub各項目定義変換処理(wstrData, C_仕入先)
 
         wstrData = Split(mXml画面定義.Xmlメーカー, ",")
-        Call sub各項目定義変換処理(wstrData, 8)
+        Call sub各項目定義変換処理(wstrData, C_メーカー)
 
         wstrData = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(wstrData, 9)
+        Call sub各項目定義変換処理(wstrData, C_商品)
 
         wstrData = Split(mXml画面定義.Xml得意先, ",")
-        Call sub各項目定義変換処理(wstrData, 10)
+        Call sub各項目定義変換処理(wstrData, C_得意先)
 
         wstrData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(wstrData, 11)
+        Call sub各項目定義変換処理(wstrData, C_担当者)
 
         wstrData = Split(mXml画面定義.Xmlクラス, ",")
-        Call sub各項目定義変換処理(wstrData, 12)
+        Call sub各項目定義変換処理(wstrData, C_クラス)
 
         wstrData = Split(mXml画面定義.Xml委託, ",")
-        Call sub各項目定義変換処理(wstrData, 13)
+        Call sub各項目定義変換処理(wstrData, C_委託)
 
         wstrData = Split(mXml画面定義.Xmlレポート, ",")
-        Call sub各項目定義変換処理(wstrData, 14)
+        Call sub各項目定義変換処理(wstrData, C_レポート)
 
         wstrData = Split(mXml画面定義.Xmlレジ, ",")
-        Call sub各項目定義変換処理(wstrData, 15)
+        Call sub各項目定義変換処理(wstrData, C_レジ)
 
         wstrData = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(wstrData, 16)
+        Call sub各項目定義変換処理(wstrData, C_品番)
 
         wstrData = Split(mXml画面定義.Xmlカラー, ",")
-        Call sub各項目定義変換処理(wstrData, 17)
+        Call sub各項目定義変換処理(wstrData, C_カラー)
 
         wstrData = Split(mXml画面定義.Xmlサイズ, ",")
-        Call sub各項目定義変換処理(wstrData, 18)
+        Call sub各項目定義変換処理(wstrData, C_サイズ)
 
         wstrData = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(wstrData, 19)
+        Call sub各項目定義変換処理(wstrData, C_季節)
 
         wstrData = Split(mXml画面定義.Xml年月日, ",")
-        Call sub各項目定義変換処理(wstrData, 20)
+        Call sub各項目定義変換処理(wstrData, C_年月日)
 
         wstrData = Split(mXml画面定義.Xml年月日２, ",")
-        Call sub各項目定義変換処理(wstrData, 21)
+        Call sub各項目定義変換処理(wstrData, C_年月日２)
 
         wstrData = Split(mXml画面定義.Xml年月日３, ",")
-        Call sub各項目定義変換処理(wstrData, 22)
+        Call sub各項目定義変換処理(wstrData, C_年月日３)
 
         wstrData = Split(mXml画面定義.Xml年月日４, ",")
-        Call sub各項目定義変換処理(wstrData, 23)
+        Call sub各項目定義変換処理(wstrData, C_年月日４)
 
         wstrData = Split(mXml画面定義.Xml年月日５, ",")
-        Call sub各項目定義変換処理(wstrData, 24)
+        Call sub各項目定義変換処理(wstrData, C_年月日５)
 
         ' Slots 25 and 26 are skipped, so no row fills them here.
         wstrData = Split(mXml画面定義.Xml店舗１, ",")
-        Call sub各項目定義変換処理(wstrData, 27)
+        Call sub各項目定義変換処理(wstrData, C_店舗１)
 
         wstrData = Split(mXml画面定義.Xmlテンダー, ",")
-        Call sub各項目定義変換処理(wstrData, 28)
+        Call sub各項目定義変換処理(wstrData, C_テンダー)
         'チェックボックス処理
         wstrData = Split(mXml画面定義.Xmlチェック1, ",")
         ' Check box, radio and header data start at slot 1. Slot 0 of those arrays is not filled
         ' here.
-        Call subチェックボックス定義変換処理(wstrData, 1)
+        Call subチェックボックス定義変換処理(wstrData, C_チェック1)
 
         wstrData = Split(mXml画面定義.Xmlチェック2, ",")
-        Call subチェックボックス定義変換処理(wstrData, 2)
+        Call subチェックボックス定義変換処理(wstrData, C_チェック2)
 
 
         'ラジオボタン定義文書をデータに入れる
         wstrData = Split(mXml画面定義.Xmlラジオ1, ",")
-        Call subラジオボックス定義変換処理(wstrData, 1)
+        Call subラジオボックス定義変換処理(wstrData, C_ラジオ1)
 
         wstrData = Split(mXml画面定義.Xmlラジオ2, ",")
-        Call subラジオボックス定義変換処理(wstrData, 2)
+        Call subラジオボックス定義変換処理(wstrData, C_ラジオ2)
         'ラジオボタン定義文書をデータに入れる
         wstrData = Split(mXml画面定義.Xmlラジオ3, ",")
-        Call subラジオボックス定義変換処理(wstrData, 3)
+        Call subラジオボックス定義変換処理(wstrData, C_ラジオ3)
 
         '帳票ヘッダー
         wstrData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        Call sub帳票ヘッダー項目定義変換処理(wstrData, 1)
+        Call sub帳票ヘッダー項目定義変換処理(wstrData, C_ヘッダー1)
 
         wstrData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        Call sub帳票ヘッダー項目定義変換処理(wstrData, 2)
+        Call sub帳票ヘッダー項目定義変換処理(wstrData, C_ヘッダー2)
 
         wstrData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        Call sub帳票ヘッダー項目定義変換処理(wstrData, 3)
+        Call sub帳票ヘッダー項目定義変換処理(wstrData, C_ヘッダー3)
 
         wstrData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        Call sub帳票ヘッダー項目定義変換処理(wstrData, 4)
+        Call sub帳票ヘッダー項目定義変換処理(wstrData, C_ヘッダー4)
 
         '各帳票出力時のプリンタ選択コード
         gstrPrinterNm = mXml画面定義.Xmlプリンター

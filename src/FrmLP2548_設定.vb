@@ -6,7 +6,7 @@ Public Class FrmLP2548_設定
     ''' <summary>
     ''' Indexes 1 to 24 match the function key numbers.
     ''' </summary>
-    Dim Fkey(24) As Boolean
+    Dim Fkey(C_MAX_Fkey) As Boolean
 
     Private Const F終了 As Integer = 1
     Private Const F中止 As Integer = 3
@@ -42,7 +42,7 @@ Public Class FrmLP2548_設定
         CntFP.mcntFPcolFColor(F実行) = System.Drawing.Color.DarkGreen
 
         ' 状態確保
-        For intCNT = 1 To 24
+        For intCNT = 1 To C_MAX_Fkey
             Fkey(intCNT) = CntFP.mcntFPintF_FUNC(intCNT)
         Next intCNT
         ' F_Key画面表示
