@@ -178,9 +178,9 @@ Partial Public Class FrmLP2548
 
         Dim intI As Integer                         'ループカウンタ
         Dim intJ As Integer                         'ループカウンタ
-        Dim mdtbMain As DataTable                       '作業用テーブル
+        Dim dtbWork As DataTable                       '作業用テーブル
         Dim drwData As DataRowView                  'データーロウ
-        Dim mdvwMain As DataView                        'データービュー
+        Dim dvwMain As DataView                        'データービュー
 
         '初期化
         gdtbMain.Clear()
@@ -330,18 +330,18 @@ Partial Public Class FrmLP2548
         CntFP.Refresh()
 
         'ソート処理
-        mdvwMain = gdtbMain.DefaultView
-        mdtbMain = gdtbMain.Clone
-        mdvwMain.Sort = "LINE"
+        dvwMain = gdtbMain.DefaultView
+        dtbWork = gdtbMain.Clone
+        dvwMain.Sort = "LINE"
 
-        For Each drwData In mdvwMain
-            mdtbMain.ImportRow(drwData.Row)
+        For Each drwData In dvwMain
+            dtbWork.ImportRow(drwData.Row)
         Next
 
         gdtbMain.Clear()
         ' gdtbMain now points to a new table. Any binding or variable still holding the old table
         ' sees it cleared and empty.
-        gdtbMain = mdtbMain
+        gdtbMain = dtbWork
 
         CntFP.mcntFPintPbar(1) = 17
         CntFP.cntsubFP_Disp(6)

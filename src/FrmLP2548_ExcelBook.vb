@@ -345,8 +345,8 @@ Partial Public Class FrmLP2548
                 For intColumn = 1 To 36
                     ' This covers rows 1 to 91 below gintRow_Pos and columns 1 to 36. Column 0
                     ' keeps its defaults.
-                    .Cell(gintRow_Pos + intRowCnt, intColumn).Alignment = 3
-                    .Cell(gintRow_Pos + intRowCnt, intColumn).VertAlignment = 2
+                    .Cell(gintRow_Pos + intRowCnt, intColumn).Alignment = DataDynamics.SpreadBuilder.Style.HorzAlignments.Right
+                    .Cell(gintRow_Pos + intRowCnt, intColumn).VertAlignment = DataDynamics.SpreadBuilder.Style.VertAlignments.Bottom
                     .Cell(gintRow_Pos + intRowCnt, intColumn).FontSize = 11.5
                     .Cell(gintRow_Pos + intRowCnt, intColumn).FontBold = False
                     .Cell(gintRow_Pos + intRowCnt, intColumn).FontName = "MS UI Gothic"
